@@ -131,7 +131,7 @@ Public NotInheritable Class Circulo
     ''' <summary>
     ''' A circle has no end points to swap, so this returns the same center and radius.
     ''' </summary>
-    Function CambiarPuntosArco() As Linea
+    Overrides Function CambiarPuntosArco() As Linea
         '[============================================================
         'Devuelve una copia de la linea con los puntos invertidos
         'Retorno:Linea

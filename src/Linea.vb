@@ -1,0 +1,61 @@
+''' <summary>
+''' Common base of Recta, Arco and Circulo: the box fields and the operations that Polilinea calls
+''' on each of its lines.
+''' </summary>
+Public MustInherit Class Linea
+
+#Region "Campos de la Linea"
+
+    Public xMin, xMax, yMin, yMax As Double    'Coordenadas maximas y minimas de la entidad
+    Private pA, pB As Punto    'Punto A y Punto B, inicio y final de la linea
+
+#End Region
+
+#Region "Propiedades de la Linea"
+
+    Public Overridable Property A() As Punto
+        '[============================================================
+        'Propiedad Punto A de la Linea
+        '============================================================]
+        Get
+            Return pA
+        End Get
+        Set(ByVal Value As Punto)
+            pA = Value
+        End Set
+    End Property
+    Public Overridable Property B() As Punto
+        '[============================================================
+        'Propiedad Punto B de la Linea
+        '============================================================]
+        Get
+            Return pB
+        End Get
+        Set(ByVal Value As Punto)
+            pB = Value
+        End Set
+    End Property
+
+#End Region
+
+
+#Region "Métodos de la Linea"
+
+    '[============================================================
+    'Métodos que cada entidad (Recta, Arco, Circulo) implementa
+    '============================================================]
+    MustOverride Sub ObtenerCoordenadasMaxMin()
+    MustOverride Sub Relativizar(ByVal pto As Punto)
+    MustOverride Sub Desplazar(ByVal cx As Double, ByVal cy As Double)
+    MustOverride Sub RellenarDeString(ByVal str As String)
+    MustOverride Function PasarAString() As String
+    MustOverride Sub RotarRespectoA(ByVal p As Punto, ByVal ang As Double)
+    MustOverride Function Copiar() As Linea
+    MustOverride Function CambiarPuntosArco() As Linea
+    MustOverride Function Simetria() As Linea
+    MustOverride Function Puntos() As Punto()
+    MustOverride Function SacarXPuntoInferior(ByVal y As Double) As Double
+
+#End Region
+
+End Class
