@@ -102,12 +102,12 @@ Public NotInheritable Class Punto
     End Function
 
     ''' <summary>
-    ''' Mirrors across the Y axis.
+    ''' Mirrors across the X axis.
     ''' </summary>
     Public Function Simetria() As Punto
         Simetria = New Punto
-        Simetria.X = -Me.X
-        Simetria.Y = Me.Y
+        Simetria.X = Me.X
+        Simetria.Y = -Me.Y
     End Function
 
     ''' <summary>
@@ -281,6 +281,7 @@ Public NotInheritable Class Punto
         Dim CortaDcha As Integer
 
         For i = 1 To 360
+            d = d + c1
             If d > (2 * Math.PI) Then
                 d -= (2 * Math.PI)
             End If
@@ -300,7 +301,6 @@ Public NotInheritable Class Punto
 
             End If
 
-            d = d + c1
             Pto1 = Pto2
             Pto2 = New Punto
 

@@ -124,7 +124,7 @@ Public NotInheritable Class Recta
     End Function
 
     ''' <summary>
-    ''' Mirrors both ends across the Y axis and returns a new segment. Stored bounds are not carried
+    ''' Mirrors both ends across the X axis and returns a new segment. Stored bounds are not carried
     ''' over.
     ''' </summary>
     Public Overrides Function Simetria() As Linea
