@@ -39,7 +39,7 @@ Public Module Structures
         <MarshalAs(UnmanagedType.I4)> Public Cantidad As Integer
         <MarshalAs(UnmanagedType.I4)> Public Index As Integer
         <MarshalAs(UnmanagedType.I4)> Public Rotacion As Int32
-        <MarshalAs(UnmanagedType.I4)> Public Centro As String
+        <MarshalAs(UnmanagedType.BStr)> Public Centro As String
     End Structure
     Public Structure TSobrante
         <MarshalAs(UnmanagedType.I4)> Public Cantidad As Int32
