@@ -3,6 +3,9 @@
 ''' </summary>
 Module Ayudas
 
+    ' Square of side 10 whose upper-left half is an arc about (5,5) from A (10,10) to B (0,0).
+    Public Const POLI_REDONDEADA As String = "3|0;0;0;10;0|0;10;0;10;10|1;10;10;0;0;5;5;7.0710678;0;0;0.7853982;3.9269908"
+
     Function Pto(ByVal x As Double, ByVal y As Double) As Punto
         Return New Punto With {.X = x, .Y = y}
     End Function

@@ -103,7 +103,7 @@ Public Class PolilineaTests
 
     <Fact>
     Public Sub SimetriaReflejaLaPolilinea()
-        Dim p As Polilinea = Leer("3|0;0;0;10;0|0;10;0;10;10|1;10;10;0;0;5;5;7.0710678;0;0;0.7853982;3.9269908")
+        Dim p As Polilinea = Leer(POLI_REDONDEADA)
         Dim espejo As Polilinea = p.Simetria()
         Dim puntosEspejo As Punto() = espejo.Puntos()
         For Each q As Punto In p.Puntos()

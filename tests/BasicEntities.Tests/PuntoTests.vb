@@ -46,7 +46,7 @@ Public Class PuntoTests
         Assert.Equal(0, Pto(15, 5).CortaDcha(cuadrado))
         Assert.Equal(2, Pto(-5, 5).CortaDcha(cuadrado))
 
-        Dim redondeada As Polilinea = Leer("3|0;0;0;10;0|0;10;0;10;10|1;10;10;0;0;5;5;7.0710678;0;0;0.7853982;3.9269908")
+        Dim redondeada As Polilinea = Leer(POLI_REDONDEADA)
         Assert.Equal(1, Pto(0, 8).CortaDcha(redondeada))
 
         Dim circulo As Polilinea = Leer("1|2;0;0;0;0;5;5;2")
