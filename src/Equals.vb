@@ -77,7 +77,7 @@ Public Module Equals
         Return Compare(v1, v2, tolerance) > 0
     End Function
     Public Function IsGreater3(ByVal v1 As Double, ByVal v2 As Double, ByVal tolerance As Double) As Boolean
-        Return Compare(v1, v2, mTolerance3) > 0
+        Return Compare(v1, v2, tolerance) > 0
     End Function
 
     ''' <summary>
