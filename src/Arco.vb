@@ -97,7 +97,7 @@ Public NotInheritable Class Arco
         'Obtiene las coordenadas maximas y minimas
         '============================================================]
         Dim dAngulo As Double       'Angulo de la entidad
-        Dim dAngioIni As Double      'Angulo de inicio
+        Dim dAngIni As Double        'Angulo de inicio
         Dim dx As Double             'Coordenada X del Centro del Arco
         Dim dy As Double             'Coordenada Y del Centro del Arco
         Dim iCont As Integer
@@ -107,19 +107,19 @@ Public NotInheritable Class Arco
         xMin = Double.MaxValue
         yMin = Double.MaxValue
 
-        dAngioIni = AnguloInicio        'Valor actual como angulo inicial
+        dAngIni = AnguloInicio          'Valor actual como angulo inicial
         dx = Centro.X            'Coordenada X del Centro del Arco
         dy = Centro.Y            'Coordenada Y del Centro del Arco
 
         ' Sweep of the arc. For a wrapping arc it is measured through zero, e.g. start 5.5 and end
         ' 0.5 give 2π - 5.0, about 1.283.
-        If dAngioIni < AnguloFin Then   'Se calcula el Angulo 
-            dAngulo = AnguloFin - dAngioIni
+        If dAngIni < AnguloFin Then     'Se calcula el Angulo 
+            dAngulo = AnguloFin - dAngIni
         Else                         ' -.-
-            dAngulo = 2 * Math.PI - (dAngioIni - AnguloFin)
+            dAngulo = 2 * Math.PI - (dAngIni - AnguloFin)
         End If
 
-        If dAngioIni < AnguloFin Then
+        If dAngIni < AnguloFin Then
             If Math.PI / 2 >= AnguloInicio AndAlso Math.PI / 2 <= AnguloInicio + dAngulo Then
                 yMax = Centro.Y + Radio
             End If
@@ -165,12 +165,12 @@ Public NotInheritable Class Arco
         ' Samples run from the start angle to one step short of the end, and the end point is
         ' added just below.
         For iCont = 1 To 360
-            If dAngioIni >= 2 * Math.PI Then dAngioIni = dAngioIni - 2 * Math.PI
-            If dx + Radio * Math.Cos(dAngioIni) < xMin Then xMin = dx + Radio * Math.Cos(dAngioIni) 'Valor minimo
-            If dx + Radio * Math.Cos(dAngioIni) > xMax Then xMax = dx + Radio * Math.Cos(dAngioIni) 'Valor maximo
-            If dy + Radio * Math.Sin(dAngioIni) < yMin Then yMin = dy + Radio * Math.Sin(dAngioIni)
-            If dy + Radio * Math.Sin(dAngioIni) > yMax Then yMax = dy + Radio * Math.Sin(dAngioIni)
-            dAngioIni = dAngioIni + dAngulo
+            If dAngIni >= 2 * Math.PI Then dAngIni = dAngIni - 2 * Math.PI
+            If dx + Radio * Math.Cos(dAngIni) < xMin Then xMin = dx + Radio * Math.Cos(dAngIni) 'Valor minimo
+            If dx + Radio * Math.Cos(dAngIni) > xMax Then xMax = dx + Radio * Math.Cos(dAngIni) 'Valor maximo
+            If dy + Radio * Math.Sin(dAngIni) < yMin Then yMin = dy + Radio * Math.Sin(dAngIni)
+            If dy + Radio * Math.Sin(dAngIni) > yMax Then yMax = dy + Radio * Math.Sin(dAngIni)
+            dAngIni = dAngIni + dAngulo
         Next
 
         If dx + Radio * Math.Cos(AnguloFin) < xMin Then xMin = dx + Radio * Math.Cos(AnguloFin)
@@ -407,8 +407,6 @@ Public NotInheritable Class Arco
         pTemp.X = Centro.X + Radio * Math.Cos(dFin)
         pTemp.Y = Centro.Y + Radio * Math.Sin(dFin)
         ReDim Preserve aPuntos(iContArray)
-        aPuntos(iContArray) = pTemp
-
         aPuntos(iContArray) = pTemp
         Return aPuntos
     End Function
