@@ -23,7 +23,7 @@ Public NotInheritable Class Punto
             dTolerance = dTol
         End Sub
 
-#Region "IEqualityComparer(Of Point2D) Members"
+#Region "IEqualityComparer(Of Punto) Members"
 
         Public Overloads Function Equals(ByVal p1 As Punto, ByVal p2 As Punto) As Boolean Implements System.Collections.Generic.IEqualityComparer(Of Punto).Equals
             If dTolerance <= 0 Then
@@ -195,8 +195,8 @@ Public NotInheritable Class Punto
     ''' larger. For start 0 and end π/2 the step is π/90.
     ''' </summary>
     Private Function CortaDchaArco(ByVal a As Arco) As Integer
-        Dim AngInicial, AngFinal As Double
-        If a.AnguloInicio < a.AnguloFin Then AngInicial = (a.AnguloFin - a.AnguloInicio) / 45 Else AngInicial = ((2 * Math.PI) - a.AnguloInicio + a.AnguloFin) / 45
+        Dim Incremento As Double
+        If a.AnguloInicio < a.AnguloFin Then Incremento = (a.AnguloFin - a.AnguloInicio) / 45 Else Incremento = ((2 * Math.PI) - a.AnguloInicio + a.AnguloFin) / 45
 
         Dim PtoINI As New Punto
         PtoINI.X = a.Centro.X + (a.Radio * Math.Cos(a.AnguloInicio))
@@ -207,16 +207,16 @@ Public NotInheritable Class Punto
         ' runs from the end angle with a negative step.
         If PtoINI.IsEquales(PtoINI, a.A) Then
             AnguloI = a.AnguloInicio : AnguloF = a.AnguloFin
-            AngInicial = Math.Abs(AngInicial)
+            Incremento = Math.Abs(Incremento)
         Else
             AnguloI = a.AnguloFin : AnguloF = a.AnguloInicio
-            AngInicial = -Math.Abs(AngInicial)
+            Incremento = -Math.Abs(Incremento)
         End If
 
         Dim Pto1 As New Punto
         Pto1.X = a.Centro.X + (a.Radio * Math.Cos(AnguloI))
         Pto1.Y = a.Centro.Y + (a.Radio * Math.Sin(AnguloI))
-        AnguloI = AnguloI + AngInicial
+        AnguloI = AnguloI + Incremento
 
         Dim Pto2 As New Punto
         Dim CortaDcha As Integer
@@ -257,7 +257,7 @@ Public NotInheritable Class Punto
                 End If
             End If
 
-            AnguloI = AnguloI + AngInicial
+            AnguloI = AnguloI + Incremento
             Pto1 = Pto2
             Pto2 = New Punto
         Next
