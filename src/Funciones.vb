@@ -35,8 +35,7 @@ Public Module Funciones
         'Parámetros(Double(Número a formatear))
         'Retorno(String)
         '============================================================]
-        Dim re As System.String = System.Math.Round(n, 6).ToString
-        Return Replace(re, ",", ".")        'Remplaza la coma por el punto
+        Return Replace(Math.Round(n, 6).ToString, ",", ".")        'Remplaza la coma por el punto
     End Function
 
 #End Region

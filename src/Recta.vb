@@ -109,8 +109,8 @@ Public NotInheritable Class Recta
 
     Public Overrides Function Copiar() As Linea
         Copiar = New Recta
-        CType(Copiar, Recta).A = Me.A.Copiar()
-        CType(Copiar, Recta).B = Me.B.Copiar()
+        Copiar.A = Me.A.Copiar()
+        Copiar.B = Me.B.Copiar()
         Copiar.xMin = xMin
         Copiar.xMax = xMax
         Copiar.yMin = yMin
@@ -118,9 +118,7 @@ Public NotInheritable Class Recta
     End Function
 
     Public Overrides Function CambiarPuntosArco() As Linea
-        Dim x12 = Me.A
-        Dim x21 = Me.B
-        Return New Recta(x12.X, x12.Y, x21.X, x21.Y)
+        Return New Recta(Me.A.X, Me.A.Y, Me.B.X, Me.B.Y)
     End Function
 
     ''' <summary>
@@ -128,9 +126,9 @@ Public NotInheritable Class Recta
     ''' over.
     ''' </summary>
     Public Overrides Function Simetria() As Linea
-        Dim s12 = Me.A.Simetria()
-        Dim s21 = Me.B.Simetria()
-        Return New Recta(s12.X, s12.Y, s21.X, s21.Y)
+        Dim simA = Me.A.Simetria()
+        Dim simB = Me.B.Simetria()
+        Return New Recta(simA.X, simA.Y, simB.X, simB.Y)
     End Function
 
 End Class
