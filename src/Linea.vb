@@ -7,34 +7,16 @@ Public MustInherit Class Linea
 #Region "Campos de la Linea"
 
     Public xMin, xMax, yMin, yMax As Double    'Coordenadas maximas y minimas de la entidad
-    Private pA, pB As Punto    'Punto A y Punto B, inicio y final de la linea
 
 #End Region
 
 #Region "Propiedades de la Linea"
 
+    '[============================================================
+    'Puntos A y B, inicio y final de la linea. Recta y Arco los sobrescriben
+    '============================================================]
     Public Overridable Property A() As Punto
-        '[============================================================
-        'Propiedad Punto A de la Linea
-        '============================================================]
-        Get
-            Return pA
-        End Get
-        Set(ByVal Value As Punto)
-            pA = Value
-        End Set
-    End Property
     Public Overridable Property B() As Punto
-        '[============================================================
-        'Propiedad Punto B de la Linea
-        '============================================================]
-        Get
-            Return pB
-        End Get
-        Set(ByVal Value As Punto)
-            pB = Value
-        End Set
-    End Property
 
 #End Region
 
